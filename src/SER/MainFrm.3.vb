@@ -81,6 +81,39 @@ Partial Public Class MainFrm
         prselpan.Visible = False
     End Sub
 
+    Private Sub FillCombo()
+        userlist = ProfileCombo("UProfile", usercombo, UprofileID)
+        sitelist = ProfileCombo("SProfile", sitecombo, SprofileID)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the combo with the profiles of the table, selects the one whose ID is given, and
+    ''' returns their IDs in the combo's order.
+    ''' </summary>
+    Private Function ProfileCombo(ByVal table As String, ByVal combo As ComboBox, ByVal selected As String) As Integer()
+        Dim i As Integer
+        Dim profiles As New DataSet
+        Dim DBMotoareDapr As New OleDbDataAdapter
+        DBMotoare.ConnectionString = DBMotoareConnStr
+        DBMotoareDapr.SelectCommand = New OleDbCommand("SELECT * FROM " & table, DBMotoare)
+        DBMotoareDapr.Fill(profiles)
+        Dim ids(profiles.Tables(0).Rows.Count - 1) As Integer
+        combo.Items.Clear()
+        For i = 0 To ids.Length - 1
+            ids(i) = profiles.Tables(0).Rows(i).Item(0)
+            combo.Items.Add(ProfileText(profiles.Tables(0).Rows(i)))
+            If ids(i).ToString = selected Then combo.SelectedIndex = i
+        Next
+        Return ids
+    End Function
+
+    ''' <summary>
+    ''' A profile as the lists show it: its first two columns after the key.
+    ''' </summary>
+    Private Function ProfileText(ByVal profile As DataRow) As String
+        Return profile(1).ToString & " " & profile(2).ToString
+    End Function
+
 #End Region
 
 #Region "Change password panel"
@@ -92,13 +125,45 @@ Partial Public Class MainFrm
         chpan.Visible = True
     End Sub
 
-    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
         hideallConfg()
         chpanShow()
 
     End Sub
     Private Sub chpanhide()
         chpan.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Loads the profiles of the chosen type into ds, where they are changed until Finish.
+    ''' </summary>
+    Private Sub nextbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nextbut.Click
+        Try
+            sitetype = siteradio.Checked
+            DbCon = New OleDbConnection
+            DbCon.ConnectionString = DBMotoareConnStr
+            ds = New DataSet
+            If sitetype Then
+                SProfAdapter = New OleDbDataAdapter
+                SProfAdapter.SelectCommand = New OleDbCommand("SELECT * FROM SProfile", DbCon)
+                Dim builder As New OleDbCommandBuilder(SProfAdapter)
+                scounter = SProfAdapter.Fill(ds)
+            Else
+                UProfAdapter = New OleDbDataAdapter
+                UProfAdapter.SelectCommand = New OleDbCommand("SELECT * FROM UProfile", DbCon)
+                Dim builder As New OleDbCommandBuilder(UProfAdapter)
+                ucounter = UProfAdapter.Fill(ds)
+            End If
+            chpanhide()
+            listvFill()
+            listpanshow()
+        Catch ex As Exception
+            Dim er As New ErrReport(ex)
+            er.ShowDialog(Me)
+            If er.getResult = DialogResult.Yes Then
+                senderr(er.GetQuerry)
+            End If
+        End Try
     End Sub
 #End Region
 
@@ -125,6 +190,71 @@ Partial Public Class MainFrm
     End Sub
     Private Sub listpanhide()
         listpan.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Lists the profiles that are not deleted; each item keeps its row in Tag.
+    ''' </summary>
+    Private Sub listvFill()
+        listv.Items.Clear()
+        For Each profile As DataRow In ds.Tables(0).Rows
+            If profile.RowState <> DataRowState.Deleted Then
+                Dim it As New ListViewItem(profile(0).ToString)
+                it.SubItems.Add(ProfileText(profile))
+                it.Tag = profile
+                listv.Items.Add(it)
+            End If
+        Next
+    End Sub
+
+    Private Sub addbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addbut.Click
+        temprow = ds.Tables(0).NewRow
+        If New ProfileDlg().ShowDialog(Me) = DialogResult.OK Then
+            ds.Tables(0).Rows.Add(temprow)
+            listvFill()
+        End If
+    End Sub
+
+    Private Sub modbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles modbut.Click
+        If listv.SelectedItems.Count > 0 Then
+            temprow = listv.SelectedItems(0).Tag
+            If New ProfileDlg().ShowDialog(Me) = DialogResult.OK Then listvFill()
+        End If
+    End Sub
+
+    Private Sub delbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles delbut.Click
+        If listv.SelectedItems.Count > 0 Then
+            CType(listv.SelectedItems(0).Tag, DataRow).Delete()
+            listvFill()
+        End If
+    End Sub
+
+    Private Sub undobut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles undobut.Click
+        ds.RejectChanges()
+        listvFill()
+    End Sub
+
+    Private Sub finishbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles finishbut.Click
+        Try
+            If sitetype Then
+                SProfAdapter.Update(ds)
+            Else
+                UProfAdapter.Update(ds)
+            End If
+            hideallConfg()
+            cfgHelpPnlshow()
+        Catch ex As Exception
+            Dim er As New ErrReport(ex)
+            er.ShowDialog(Me)
+            If er.getResult = DialogResult.Yes Then
+                senderr(er.GetQuerry)
+            End If
+        End Try
+    End Sub
+
+    Private Sub back2but_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles back2but.Click
+        listpanhide()
+        chpanShow()
     End Sub
 #End Region
 
@@ -193,6 +323,10 @@ Partial Public Class MainFrm
         browserPnl.Visible = False
     End Sub
 
+    Private Sub browserPnl_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles browserPnl.VisibleChanged
+        If browserPnl.Visible = False Then Me.BackgroundImage = sBMP
+    End Sub
+
 #End Region
 
 #Region "Choice panel"
@@ -248,6 +382,16 @@ Partial Public Class MainFrm
 
     Private Sub HelpPnlHide()
         HelpPnl.Visible = False
+    End Sub
+
+    Private Sub cfgHelpPnlshow()
+        cfgHelpPnl.Location = lPanelLocation
+        cfgHelpPnl.Size = lPanelSize
+        cfgHelpPnl.Visible = True
+    End Sub
+
+    Private Sub cfgHelpPnlhide()
+        cfgHelpPnl.Visible = False
     End Sub
 
 #End Region
@@ -326,7 +470,7 @@ Partial Public Class MainFrm
 
 
 #Region "Button on connect panel"
-    Private Sub okcbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub okcbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles okcbut.Click
 
         Try
 
@@ -375,7 +519,7 @@ Partial Public Class MainFrm
 #End Region
 
 #Region "Button on profile selection panel"
-    Private Sub okprbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub okprbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles okprbut.Click
         Try
 
 
@@ -403,7 +547,7 @@ Partial Public Class MainFrm
 
 #Region "Button on configuration panel"
 
-    Private Sub consetbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub consetbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles consetbut.Click
         hideallConfg()
         conpanShow()
     End Sub
@@ -454,7 +598,7 @@ Partial Public Class MainFrm
 #End Region
 
 #Region "Button on configuration panel"
-    Private Sub testbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub testbut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles testbut.Click
 
         If auth() = True Then
             MsgBox("Authentification successfull!", MsgBoxStyle.OkOnly, "Success!")
@@ -466,7 +610,7 @@ Partial Public Class MainFrm
 #End Region
 
 #Region "Button on configuration panel"
-    Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button25.Click
         Try
 
             ConUser = TextBox2.Text
@@ -501,11 +645,11 @@ Partial Public Class MainFrm
 
 #End Region
 
-    Private Sub Button24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button24.Click
         Me.Close()
     End Sub
 
-    Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button22.Click
         Dim state As Boolean
         state = True
         ' Toggles the advanced group box. Case state is Case True, so exactly one branch runs.
@@ -565,7 +709,21 @@ Partial Public Class MainFrm
 
 #Region "Main form buttons"
 
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        hideallmain()
+        UpdatePnlShow()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        hideallmain()
+        choicePnlHide()
+        Me.BackgroundImage = cBMP
+        configPnlShow()
+        cfgHelpPnlshow()
+    End Sub
+
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
+
         hideallmain()
         RegPnlShow()
     End Sub
@@ -747,7 +905,7 @@ Partial Public Class MainFrm
         End Try
     End Sub
 
-    Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button21.Click
         configPnlHide()
         hideallConfg()
         ' Returning from configuration restores the main background image and the right-hand
@@ -763,7 +921,7 @@ Partial Public Class MainFrm
 
     End Sub
 
-    Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button18.Click
         hideallConfg()
         prselpanShow()
     End Sub

@@ -5,13 +5,13 @@ Namespace SER
 Partial Public Class MainFrm
     Inherits System.Windows.Forms.Form
 
-    Private Sub MainFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MainFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' A missing image file throws here, so the rest of the setup is skipped and only the
             ' error dialog appears.
-            sBMP = New Bitmap(Application.StartupPath & "\images\sBMP.jpg")
-            bBMP = New Bitmap(Application.StartupPath & "\images\bBMP.jpg")
-            cBMP = New Bitmap(Application.StartupPath & "\images\cBMP.jpg")
+            sBMP = New Bitmap(Path.Combine(Application.StartupPath, "images", "sBMP.jpg"))
+            bBMP = New Bitmap(Path.Combine(Application.StartupPath, "images", "bBMP.jpg"))
+            cBMP = New Bitmap(Path.Combine(Application.StartupPath, "images", "cBMP.jpg"))
             Me.BackgroundImage = sBMP
             ' Chr(13) & Chr(10) is a CR LF line break between the heading and the text.
             Label23.Text = "UPDATE:" & Chr(13) & Chr(10) & "           If you press the update button, the program will connect to the SER Server and retrieve an update for the local search engines list. In the update window the following information will be displayed: status of the connection, number of updates retrieved from server, the beginning/ending time for the update and the elapsed time."
@@ -88,7 +88,7 @@ Partial Public Class MainFrm
         End Try
         fs.Close()
     End Sub
-    Private Sub MainFrm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub MainFrm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         Try
             ' MessageBox.Show returns a DialogResult. The test works because MsgBoxResult.Yes and

@@ -491,7 +491,32 @@ Partial Public Class MainFrm
         End Try
     End Function
 
+    ''' <summary>
+    ''' Applies update.txt to the engine database, one statement a line, in order.
+    ''' </summary>
+    Private Sub updatemdb()
+        Dim statements() As String = File.ReadAllLines(Application.StartupPath & "\update.txt")
+        Dim i As Integer
+        Me.nbofupd.Text = statements.Length
+        Me.DBMotoare.ConnectionString = DBMotoareConnStr
+        Me.DBMotoare.Open()
+        Try
+            For i = 0 To statements.Length - 1
+                Me.curentTB.Text = i + 1
+                Application.DoEvents()
+                Dim DBMotoareCmd As New OleDbCommand(statements(i), Me.DBMotoare)
+                DBMotoareCmd.ExecuteNonQuery()
+            Next
+        Finally
+            Me.DBMotoare.Close()
+        End Try
+        Dim begin() As String = Me.bgtmED.Text.Split(":")
+        Dim elapsed As TimeSpan = Now.TimeOfDay - New TimeSpan(0, begin(0), begin(1), begin(2), begin(3))
+        Me.ElapsedTB.Text = elapsed.Hours.ToString & ":" & elapsed.Minutes.ToString & ":" & elapsed.Seconds.ToString & ":" & elapsed.Milliseconds.ToString
+    End Sub
+
     Private Function Autentificare() As Boolean
+
 
         Try
             Dim cevaprimit As String
@@ -568,6 +593,53 @@ Partial Public Class MainFrm
             End If
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Signs in with the connection panel's user and password, as Autentificare does with the
+    ''' stored ones, but always asks the server.
+    ''' </summary>
+    Private Function auth() As Boolean
+        Try
+            If Me.TcpClient1.Connected = False Then
+                Me.TcpClient1.Port = Me.serverport
+                Me.TcpClient1.Host = Me.serverIP
+                Me.TcpClient1.Connect()
+            End If
+            Me.TcpClient1.Socket.WriteLn("7_" & Me.usertext.Text & " " & Me.md5(Me.passtext.Text) & "|")
+            Return Me.TcpClient1.Socket.ReadLn(Chr(10), defaultTimeout, -1).ToLower = "12_ACK|".ToLower
+        Catch ey As Indy.Sockets.IndyException.EIdException
+            Me.AutSt.Text = "Connection failed."
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Sends an error report to the server.
+    ''' </summary>
+    Private Sub senderr(ByVal querry As String)
+        Try
+            If Me.TcpClient1.Connected = False Then
+                Me.TcpClient1.Port = Me.serverport
+                Me.TcpClient1.Host = Me.serverIP
+                Me.TcpClient1.Connect()
+            End If
+            Me.TcpClient1.Socket.WriteLn("15_" & querry & "|")
+        Catch ey As Indy.Sockets.IndyException.EIdException
+            Me.AutSt.Text = "Connection failed."
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The password goes to the server as the lowercase hex MD5 of its text.
+    ''' </summary>
+    Private Function md5(ByVal text As String) As String
+        Dim hash() As Byte = New MD5CryptoServiceProvider().ComputeHash(Encoding.UTF8.GetBytes(text))
+        Dim hex As New StringBuilder
+        For Each b As Byte In hash
+            hex.Append(b.ToString("x2"))
+        Next
+        Return hex.ToString
     End Function
 
 End Class
