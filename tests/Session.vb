@@ -113,7 +113,13 @@ Public Class Session
         Next
     End Sub
 
-    Public Shared Sub Reply(ByVal dialog As Form, ByVal result As DialogResult)
+    ''' <summary>Raises a control's event as the mouse does, e.g. "OnMouseEnter".</summary>
+    Public Shared Sub Raise(ByVal target As Control, ByVal handler As String)
+        target.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+    End Sub
+
+    Public Shared Sub Reply(
+ByVal dialog As Form, ByVal result As DialogResult)
         dialog.DialogResult = result
     End Sub
 

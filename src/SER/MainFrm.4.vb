@@ -101,8 +101,10 @@ Partial Public Class MainFrm
                     TcpClient1.Socket.WriteLn("16_|")
                     TcpClient1.Disconnect()
                 End If
-                Application.Exit()
+                ' The main form closing ends Application.Run, so the program ends here. Calling
+                ' Application.Exit as well would raise Closing again and ask a second time.
             Else
+
                 ' Cancelling keeps the form open when the user answers No.
                 e.Cancel = True
             End If
