@@ -76,7 +76,9 @@ Namespace Indy.Sockets.IndyTCPClient
                     count = stream.Read(buffer, 0, buffer.Length)
                 Catch ex As IO.IOException
                     Dim cause As Global.System.Net.Sockets.SocketException = TryCast(ex.InnerException, Global.System.Net.Sockets.SocketException)
-                    If cause IsNot Nothing AndAlso cause.SocketErrorCode = Global.System.Net.Sockets.SocketError.TimedOut Then Return ""
+                    ' The timeout passed: Mono reports it as WouldBlock, .NET as TimedOut.
+                    If cause IsNot Nothing AndAlso (cause.SocketErrorCode = Global.System.Net.Sockets.SocketError.TimedOut Or cause.SocketErrorCode = Global.System.Net.Sockets.SocketError.WouldBlock) Then Return ""
+
                     Throw New IndyException.EIdException(ex.Message, ex)
                 End Try
                 If count = 0 Then Throw New IndyException.EIdException("Connection Closed Gracefully.")
