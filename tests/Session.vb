@@ -118,8 +118,23 @@ Public Class Session
         target.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
     End Sub
 
-    Public Shared Sub Reply(
-ByVal dialog As Form, ByVal result As DialogResult)
+    ''' <summary>Types the values into a profile dialog's boxes, in order, and presses OK.</summary>
+    Public Shared Sub Fill(ByVal dialog As Form, ByVal ParamArray values() As String)
+        Dim boxes As List(Of TextBox) = dialog.Controls.OfType(Of TextBox)().ToList()
+        For i As Integer = 0 To values.Length - 1
+            boxes(i).Text = values(i)
+        Next
+        dialog.AcceptButton.PerformClick()
+    End Sub
+
+    ''' <summary>Closes the program and starts it again on the same files.</summary>
+    Public Function Restart() As SER.MainFrm
+        Form.TcpClient1.Disconnect()
+        Form.Dispose()
+        Return Start()
+    End Function
+
+    Public Shared Sub Reply(ByVal dialog As Form, ByVal result As DialogResult)
         dialog.DialogResult = result
     End Sub
 
