@@ -23,6 +23,7 @@ Namespace System.Data.OleDb
     Public Class OleDbConnection
         Inherits ComponentModel.Component
         Friend ReadOnly Sqlite As New Mono.Data.Sqlite.SqliteConnection
+        Friend ReadOnly Readers As New Collections.Generic.List(Of OleDbDataReader)
         Private text As String
 
         Public Property ConnectionString() As String
@@ -41,7 +42,10 @@ Namespace System.Data.OleDb
             Sqlite.Open()
         End Sub
 
+        ''' <summary>As with OLE DB, closing the connection closes its open readers.</summary>
         Public Sub Close()
+            Readers.ForEach(Sub(reader) reader.Close())
+            Readers.Clear()
             Sqlite.Close()
         End Sub
     End Class
@@ -79,7 +83,9 @@ Namespace System.Data.OleDb
         End Property
 
         Public Function ExecuteReader() As OleDbDataReader
-            Return New OleDbDataReader(OleDbException.Run(Function() Sqlite.ExecuteReader()))
+            Dim reader As New OleDbDataReader(OleDbException.Run(Function() Sqlite.ExecuteReader()))
+            owner.Readers.Add(reader)
+            Return reader
         End Function
 
         Public Function ExecuteNonQuery() As Integer

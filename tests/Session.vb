@@ -40,6 +40,7 @@ Public Class Session
         End If
         Cfgedit.Write(Path.Combine(Folder, "user.cfg"), "/timeout", timeout)
         AddHandler answerer.Tick, AddressOf Answer
+        AddHandler Application.ThreadException, AddressOf Unhandled
         answerer.Start()
     End Sub
 
@@ -102,6 +103,11 @@ Public Class Session
         Return dialog.Text & ": " & CStr(text.GetValue(dialog))
     End Function
 
+    ''' <summary>An exception that no code of the program caught is kept in Seen too.</summary>
+    Private Sub Unhandled(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Seen.Add("Unhandled: " & e.Exception.ToString())
+    End Sub
+
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
         For Each open As Form In Application.OpenForms
             If open IsNot Form And open.Visible And open.Tag Is Nothing Then
@@ -140,6 +146,7 @@ Public Class Session
 
     Public Sub Dispose() Implements IDisposable.Dispose
         answerer.Stop()
+        RemoveHandler Application.ThreadException, AddressOf Unhandled
         If Form IsNot Nothing Then
             If Form.TcpClient1.Connected Then Form.TcpClient1.Disconnect()
             Form.Dispose()

@@ -85,8 +85,11 @@ Public Class StartTests
     Public Sub ConfigurationBackAndStatusBarHints()
         Using app As New Session("demo", "demo123")
             Dim form As SER.MainFrm = app.Start()
+            Dim main As Image = form.BackgroundImage
             app.Click(form.Button3)
+            Assert.NotSame(main, form.BackgroundImage)
             app.Click(form.Button21)
+            Assert.Same(main, form.BackgroundImage)
             Assert.True(form.choicePnl.Visible And form.HelpPnl.Visible And Not form.configPnl.Visible)
             form.Label11.Text = "ready"
             For Each hint As KeyValuePair(Of Button, String) In New Dictionary(Of Button, String) From {

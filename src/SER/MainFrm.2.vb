@@ -138,6 +138,10 @@ Partial Public Class MainFrm
         Me.DataSet1 = New System.Data.DataSet
         Me.TcpClient1 = New Indy.Sockets.IndyTCPClient.TCPClient
         Me.cnbIMG = New System.Windows.Forms.ImageList(Me.components)
+        'The buttons' icons are missing art: blank placeholders stand in their places.
+        For icon As Integer = 0 To 8
+            Me.cnbIMG.Images.Add(New System.Drawing.Bitmap(16, 16))
+        Next
         Me.SuspendLayout()
         '
         'DBMotaoreAdapter

@@ -287,7 +287,7 @@ Partial Public Class MainFrm
                         mytooltip.SetToolTip(combotext, captiontext)
                         Me.NrofComponents = Me.NrofComponents + 1
 
-                    Case "combobox"
+                    Case "radiobutton"
                         Dim lblforrb As New Windows.Forms.Label
 
                         lblforrb.Location = New Point(10, counterx)
