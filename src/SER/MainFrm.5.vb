@@ -601,11 +601,7 @@ Partial Public Class MainFrm
     ''' </summary>
     Private Function auth() As Boolean
         Try
-            If Me.TcpClient1.Connected = False Then
-                Me.TcpClient1.Port = Me.serverport
-                Me.TcpClient1.Host = Me.serverIP
-                Me.TcpClient1.Connect()
-            End If
+            ServerConnect()
             Me.TcpClient1.Socket.WriteLn("7_" & Me.usertext.Text & " " & Me.md5(Me.passtext.Text) & "|")
             Return Me.TcpClient1.Socket.ReadLn(Chr(10), defaultTimeout, -1).ToLower = "12_ACK|".ToLower
         Catch ey As Indy.Sockets.IndyException.EIdException
@@ -619,15 +615,22 @@ Partial Public Class MainFrm
     ''' </summary>
     Private Sub senderr(ByVal querry As String)
         Try
-            If Me.TcpClient1.Connected = False Then
-                Me.TcpClient1.Port = Me.serverport
-                Me.TcpClient1.Host = Me.serverIP
-                Me.TcpClient1.Connect()
-            End If
+            ServerConnect()
             Me.TcpClient1.Socket.WriteLn("15_" & querry & "|")
         Catch ey As Indy.Sockets.IndyException.EIdException
             Me.AutSt.Text = "Connection failed."
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Connects TcpClient1 to the server of the settings unless it is connected.
+    ''' </summary>
+    Private Sub ServerConnect()
+        If Me.TcpClient1.Connected = False Then
+            Me.TcpClient1.Port = Me.serverport
+            Me.TcpClient1.Host = Me.serverIP
+            Me.TcpClient1.Connect()
+        End If
     End Sub
 
     ''' <summary>
