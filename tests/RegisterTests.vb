@@ -97,7 +97,7 @@ Public Class RegisterTests
     End Sub
 
     <Fact>
-    Public Sub EachNextPageKindMovesToTheNextPage()
+    Public Sub NextEngineAndEachNextPageKind()
         Using app As New Session("demo", "demo123")
             Session.Sql("INSERT INTO Motor (EngineName, ID, EngineType, Firstpg, Pagenum) VALUES ('Kinds', 9, 1, 'http://127.0.0.1:7080/k1.html', 4);" &
                 "INSERT INTO Components (ID, ID_Motor, Caption, CompType, Nextpgbut, Purpose, NrPag, Other, Indexcomp) VALUES " &
@@ -106,8 +106,14 @@ Public Class RegisterTests
                 "(5, 9, 'Go', 'button', 'yes', '', 3, '', 'go'), (6, 9, 'More', 'link', 'yes', '', 4, '', 'more')")
             Dim form As SER.MainFrm = Ready(app)
             form.RtCB.SelectedIndex = 1
-            form.MotoareLv.Items.Cast(Of ListViewItem)().Single(Function(it) it.Text = "Kinds").Checked = True
+            For Each engine As ListViewItem In form.MotoareLv.Items
+                engine.Checked = True
+            Next
             app.Click(form.Button4)
+            Assert.Equal("http://a.example", Field(form, "cm_1").Text)
+            app.Click(form.Button12)
+            Assert.Equal("Ana", Field(form, "cm_1").Text)
+            Assert.True(form.Button11.Visible And Not form.Button12.Visible)
             app.Click(form.Button)
             app.WaitFor(Function() form.Label11.Text.StartsWith("Registration completed."))
             Dim log As String = Session.ServerLog()
