@@ -151,88 +151,88 @@ Partial Public Class MainFrm
         '
         'choicePnl
         '
-        Me.choicePnl.Location = New System.Drawing.Point(460, 10)
+        Me.choicePnl.Location = New System.Drawing.Point(595, 10)
         Me.choicePnl.Name = "choicePnl"
-        Me.choicePnl.Size = New System.Drawing.Size(170, 410)
+        Me.choicePnl.Size = New System.Drawing.Size(140, 410)
         Me.choicePnl.Visible = False
         Me.choicePnl.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button2, Me.Button8, Me.Button3, Me.Button1})
         '
         'Button2
         '
-        Me.Button2.Location = New System.Drawing.Point(10, 10)
+        Me.Button2.Location = New System.Drawing.Point(5, 10)
         Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(150, 30)
+        Me.Button2.Size = New System.Drawing.Size(130, 30)
         Me.Button2.Text = "Update"
         '
         'Button8
         '
-        Me.Button8.Location = New System.Drawing.Point(10, 50)
+        Me.Button8.Location = New System.Drawing.Point(5, 50)
         Me.Button8.Name = "Button8"
-        Me.Button8.Size = New System.Drawing.Size(150, 30)
+        Me.Button8.Size = New System.Drawing.Size(130, 30)
         Me.Button8.Text = "Register"
         '
         'Button3
         '
-        Me.Button3.Location = New System.Drawing.Point(10, 90)
+        Me.Button3.Location = New System.Drawing.Point(5, 90)
         Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(150, 30)
+        Me.Button3.Size = New System.Drawing.Size(130, 30)
         Me.Button3.Text = "Configuration"
         '
         'Button1
         '
-        Me.Button1.Location = New System.Drawing.Point(10, 130)
+        Me.Button1.Location = New System.Drawing.Point(5, 130)
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(150, 30)
+        Me.Button1.Size = New System.Drawing.Size(130, 30)
         Me.Button1.Text = "Exit"
         '
         'configPnl
         '
-        Me.configPnl.Location = New System.Drawing.Point(460, 10)
+        Me.configPnl.Location = New System.Drawing.Point(595, 10)
         Me.configPnl.Name = "configPnl"
-        Me.configPnl.Size = New System.Drawing.Size(170, 410)
+        Me.configPnl.Size = New System.Drawing.Size(140, 410)
         Me.configPnl.Visible = False
         Me.configPnl.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button18, Me.Button19, Me.consetbut, Me.Button21, Me.Button6})
         '
         'Button18
         '
-        Me.Button18.Location = New System.Drawing.Point(10, 10)
+        Me.Button18.Location = New System.Drawing.Point(5, 10)
         Me.Button18.Name = "Button18"
-        Me.Button18.Size = New System.Drawing.Size(150, 30)
+        Me.Button18.Size = New System.Drawing.Size(130, 30)
         Me.Button18.Text = "Profile selection"
         '
         'Button19
         '
-        Me.Button19.Location = New System.Drawing.Point(10, 50)
+        Me.Button19.Location = New System.Drawing.Point(5, 50)
         Me.Button19.Name = "Button19"
-        Me.Button19.Size = New System.Drawing.Size(150, 30)
+        Me.Button19.Size = New System.Drawing.Size(130, 30)
         Me.Button19.Text = "Profile administrator"
         '
         'consetbut
         '
-        Me.consetbut.Location = New System.Drawing.Point(10, 90)
+        Me.consetbut.Location = New System.Drawing.Point(5, 90)
         Me.consetbut.Name = "consetbut"
-        Me.consetbut.Size = New System.Drawing.Size(150, 30)
+        Me.consetbut.Size = New System.Drawing.Size(130, 30)
         Me.consetbut.Text = "Connection settings"
         '
         'Button21
         '
-        Me.Button21.Location = New System.Drawing.Point(10, 130)
+        Me.Button21.Location = New System.Drawing.Point(5, 130)
         Me.Button21.Name = "Button21"
-        Me.Button21.Size = New System.Drawing.Size(150, 30)
+        Me.Button21.Size = New System.Drawing.Size(130, 30)
         Me.Button21.Text = "Back"
         '
         'Button6
         '
-        Me.Button6.Location = New System.Drawing.Point(10, 170)
+        Me.Button6.Location = New System.Drawing.Point(5, 170)
         Me.Button6.Name = "Button6"
-        Me.Button6.Size = New System.Drawing.Size(150, 30)
+        Me.Button6.Size = New System.Drawing.Size(130, 30)
         Me.Button6.Text = "Exit"
         '
         'HelpPnl
         '
         Me.HelpPnl.Location = New System.Drawing.Point(10, 10)
         Me.HelpPnl.Name = "HelpPnl"
-        Me.HelpPnl.Size = New System.Drawing.Size(440, 410)
+        Me.HelpPnl.Size = New System.Drawing.Size(575, 410)
         Me.HelpPnl.Visible = False
         Me.HelpPnl.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label23, Me.Label22, Me.Label24})
         '
@@ -240,25 +240,25 @@ Partial Public Class MainFrm
         '
         Me.Label23.Location = New System.Drawing.Point(10, 10)
         Me.Label23.Name = "Label23"
-        Me.Label23.Size = New System.Drawing.Size(420, 125)
+        Me.Label23.Size = New System.Drawing.Size(555, 125)
         '
         'Label22
         '
         Me.Label22.Location = New System.Drawing.Point(10, 140)
         Me.Label22.Name = "Label22"
-        Me.Label22.Size = New System.Drawing.Size(420, 125)
+        Me.Label22.Size = New System.Drawing.Size(555, 125)
         '
         'Label24
         '
         Me.Label24.Location = New System.Drawing.Point(10, 270)
         Me.Label24.Name = "Label24"
-        Me.Label24.Size = New System.Drawing.Size(420, 125)
+        Me.Label24.Size = New System.Drawing.Size(555, 125)
         '
         'cfgHelpPnl
         '
         Me.cfgHelpPnl.Location = New System.Drawing.Point(10, 10)
         Me.cfgHelpPnl.Name = "cfgHelpPnl"
-        Me.cfgHelpPnl.Size = New System.Drawing.Size(440, 410)
+        Me.cfgHelpPnl.Size = New System.Drawing.Size(575, 410)
         Me.cfgHelpPnl.Visible = False
         Me.cfgHelpPnl.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label25, Me.Label26, Me.Label27, Me.Label28})
         '
@@ -266,31 +266,31 @@ Partial Public Class MainFrm
         '
         Me.Label25.Location = New System.Drawing.Point(10, 10)
         Me.Label25.Name = "Label25"
-        Me.Label25.Size = New System.Drawing.Size(420, 95)
+        Me.Label25.Size = New System.Drawing.Size(555, 95)
         '
         'Label26
         '
         Me.Label26.Location = New System.Drawing.Point(10, 110)
         Me.Label26.Name = "Label26"
-        Me.Label26.Size = New System.Drawing.Size(420, 95)
+        Me.Label26.Size = New System.Drawing.Size(555, 95)
         '
         'Label27
         '
         Me.Label27.Location = New System.Drawing.Point(10, 210)
         Me.Label27.Name = "Label27"
-        Me.Label27.Size = New System.Drawing.Size(420, 95)
+        Me.Label27.Size = New System.Drawing.Size(555, 95)
         '
         'Label28
         '
         Me.Label28.Location = New System.Drawing.Point(10, 310)
         Me.Label28.Name = "Label28"
-        Me.Label28.Size = New System.Drawing.Size(420, 95)
+        Me.Label28.Size = New System.Drawing.Size(555, 95)
         '
         'cfgpan
         '
         Me.cfgpan.Location = New System.Drawing.Point(10, 10)
         Me.cfgpan.Name = "cfgpan"
-        Me.cfgpan.Size = New System.Drawing.Size(440, 410)
+        Me.cfgpan.Size = New System.Drawing.Size(575, 410)
         Me.cfgpan.Visible = False
         Me.cfgpan.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label2, Me.TextBox2, Me.Label3, Me.TextBox3, Me.Button22, Me.GroupBox2, Me.Button25, Me.Button24})
         '
@@ -325,7 +325,7 @@ Partial Public Class MainFrm
         '
         Me.Button22.Location = New System.Drawing.Point(120, 80)
         Me.Button22.Name = "Button22"
-        Me.Button22.Size = New System.Drawing.Size(150, 30)
+        Me.Button22.Size = New System.Drawing.Size(130, 30)
         Me.Button22.Text = "Show advanced"
         '
         'GroupBox2
@@ -381,7 +381,7 @@ Partial Public Class MainFrm
         '
         Me.conpan.Location = New System.Drawing.Point(10, 10)
         Me.conpan.Name = "conpan"
-        Me.conpan.Size = New System.Drawing.Size(440, 410)
+        Me.conpan.Size = New System.Drawing.Size(575, 410)
         Me.conpan.Visible = False
         Me.conpan.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label6, Me.usertext, Me.Label7, Me.passtext, Me.testbut, Me.okcbut})
         '
@@ -430,7 +430,7 @@ Partial Public Class MainFrm
         '
         Me.prselpan.Location = New System.Drawing.Point(10, 10)
         Me.prselpan.Name = "prselpan"
-        Me.prselpan.Size = New System.Drawing.Size(440, 410)
+        Me.prselpan.Size = New System.Drawing.Size(575, 410)
         Me.prselpan.Visible = False
         Me.prselpan.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label8, Me.usercombo, Me.Label9, Me.sitecombo, Me.untcb, Me.okprbut})
         '
@@ -480,7 +480,7 @@ Partial Public Class MainFrm
         '
         Me.chpan.Location = New System.Drawing.Point(10, 10)
         Me.chpan.Name = "chpan"
-        Me.chpan.Size = New System.Drawing.Size(440, 410)
+        Me.chpan.Size = New System.Drawing.Size(575, 410)
         Me.chpan.Visible = False
         Me.chpan.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label10, Me.siteradio, Me.userradio, Me.nextbut})
         '
@@ -517,7 +517,7 @@ Partial Public Class MainFrm
         '
         Me.listpan.Location = New System.Drawing.Point(10, 10)
         Me.listpan.Name = "listpan"
-        Me.listpan.Size = New System.Drawing.Size(440, 410)
+        Me.listpan.Size = New System.Drawing.Size(575, 410)
         Me.listpan.Visible = False
         Me.listpan.Controls.AddRange(New System.Windows.Forms.Control() {Me.listv, Me.addbut, Me.modbut, Me.delbut, Me.undobut, Me.finishbut, Me.back2but})
         '
@@ -525,7 +525,7 @@ Partial Public Class MainFrm
         '
         Me.listv.Location = New System.Drawing.Point(10, 10)
         Me.listv.Name = "listv"
-        Me.listv.Size = New System.Drawing.Size(420, 330)
+        Me.listv.Size = New System.Drawing.Size(555, 330)
         Me.listv.View = System.Windows.Forms.View.Details
         Me.listv.FullRowSelect = True
         Me.listv.MultiSelect = False
@@ -579,7 +579,7 @@ Partial Public Class MainFrm
         '
         Me.UpdatePnl.Location = New System.Drawing.Point(10, 10)
         Me.UpdatePnl.Name = "UpdatePnl"
-        Me.UpdatePnl.Size = New System.Drawing.Size(440, 410)
+        Me.UpdatePnl.Size = New System.Drawing.Size(575, 410)
         Me.UpdatePnl.Visible = False
         Me.UpdatePnl.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label12, Me.AutSt, Me.Label13, Me.nbofupd, Me.Label14, Me.curentTB, Me.Label15, Me.bgtmED, Me.Label16, Me.endtmTB, Me.Label17, Me.ElapsedTB, Me.Button15, Me.Button17})
         '
@@ -685,7 +685,7 @@ Partial Public Class MainFrm
         '
         Me.regPnl.Location = New System.Drawing.Point(10, 10)
         Me.regPnl.Name = "regPnl"
-        Me.regPnl.Size = New System.Drawing.Size(440, 410)
+        Me.regPnl.Size = New System.Drawing.Size(575, 410)
         Me.regPnl.Visible = False
         Me.regPnl.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label18, Me.RtCB, Me.MotoareLv, Me.RichTextBox1, Me.Button4})
         '
@@ -708,7 +708,7 @@ Partial Public Class MainFrm
         '
         Me.MotoareLv.Location = New System.Drawing.Point(10, 40)
         Me.MotoareLv.Name = "MotoareLv"
-        Me.MotoareLv.Size = New System.Drawing.Size(420, 220)
+        Me.MotoareLv.Size = New System.Drawing.Size(555, 220)
         Me.MotoareLv.View = System.Windows.Forms.View.Details
         Me.MotoareLv.CheckBoxes = True
         Me.MotoareLv.FullRowSelect = True
@@ -720,12 +720,12 @@ Partial Public Class MainFrm
         '
         Me.RichTextBox1.Location = New System.Drawing.Point(10, 265)
         Me.RichTextBox1.Name = "RichTextBox1"
-        Me.RichTextBox1.Size = New System.Drawing.Size(420, 100)
+        Me.RichTextBox1.Size = New System.Drawing.Size(555, 100)
         Me.RichTextBox1.ReadOnly = True
         '
         'Button4
         '
-        Me.Button4.Location = New System.Drawing.Point(330, 372)
+        Me.Button4.Location = New System.Drawing.Point(465, 372)
         Me.Button4.Name = "Button4"
         Me.Button4.Size = New System.Drawing.Size(100, 28)
         Me.Button4.Text = "Register"
@@ -734,7 +734,7 @@ Partial Public Class MainFrm
         '
         Me.browserPnl.Location = New System.Drawing.Point(10, 10)
         Me.browserPnl.Name = "browserPnl"
-        Me.browserPnl.Size = New System.Drawing.Size(440, 410)
+        Me.browserPnl.Size = New System.Drawing.Size(575, 410)
         Me.browserPnl.Visible = False
         Me.browserPnl.Controls.AddRange(New System.Windows.Forms.Control() {Me.RichTextBox2, Me.AxWebBrowser1, Me.Button7, Me.Button9})
         '
@@ -769,7 +769,7 @@ Partial Public Class MainFrm
         '
         Me.DirectPnl.Location = New System.Drawing.Point(10, 10)
         Me.DirectPnl.Name = "DirectPnl"
-        Me.DirectPnl.Size = New System.Drawing.Size(440, 410)
+        Me.DirectPnl.Size = New System.Drawing.Size(575, 410)
         Me.DirectPnl.Visible = False
         Me.DirectPnl.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.TabPage1, Me.AxWebBrowser2, Me.Button13, Me.Button12, Me.Button11, Me.Button})
         '
@@ -782,9 +782,9 @@ Partial Public Class MainFrm
         '
         'TabPage1
         '
-        Me.TabPage1.Location = New System.Drawing.Point(5, 25)
+        Me.TabPage1.Location = New System.Drawing.Point(0, 25)
         Me.TabPage1.Name = "TabPage1"
-        Me.TabPage1.Size = New System.Drawing.Size(430, 250)
+        Me.TabPage1.Size = New System.Drawing.Size(575, 250)
         Me.TabPage1.AutoScroll = True
         Me.TabPage1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         '
@@ -792,7 +792,7 @@ Partial Public Class MainFrm
         '
         Me.AxWebBrowser2.Location = New System.Drawing.Point(5, 280)
         Me.AxWebBrowser2.Name = "AxWebBrowser2"
-        Me.AxWebBrowser2.Size = New System.Drawing.Size(430, 90)
+        Me.AxWebBrowser2.Size = New System.Drawing.Size(565, 90)
         '
         'Button13
         '
@@ -803,14 +803,14 @@ Partial Public Class MainFrm
         '
         'Button12
         '
-        Me.Button12.Location = New System.Drawing.Point(335, 375)
+        Me.Button12.Location = New System.Drawing.Point(470, 375)
         Me.Button12.Name = "Button12"
         Me.Button12.Size = New System.Drawing.Size(100, 30)
         Me.Button12.Text = "Next"
         '
         'Button11
         '
-        Me.Button11.Location = New System.Drawing.Point(225, 375)
+        Me.Button11.Location = New System.Drawing.Point(360, 375)
         Me.Button11.Name = "Button11"
         Me.Button11.Size = New System.Drawing.Size(100, 30)
         Me.Button11.Text = "Finish"
@@ -834,14 +834,14 @@ Partial Public Class MainFrm
         '
         Me.Label11.Location = New System.Drawing.Point(0, 0)
         Me.Label11.Name = "Label11"
-        Me.Label11.Size = New System.Drawing.Size(640, 22)
+        Me.Label11.Size = New System.Drawing.Size(744, 22)
         Me.Label11.Text = ""
         Me.Label11.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Label11.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'MainFrm
         '
-        Me.ClientSize = New System.Drawing.Size(640, 445)
+        Me.ClientSize = New System.Drawing.Size(744, 445)
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.choicePnl, Me.configPnl, Me.HelpPnl, Me.cfgHelpPnl, Me.cfgpan, Me.conpan, Me.prselpan, Me.chpan, Me.listpan, Me.UpdatePnl, Me.regPnl, Me.browserPnl, Me.DirectPnl, Me.Label11})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
