@@ -14,6 +14,17 @@ Public Class CfgeditTests
     End Sub
 
     <Fact>
+    Public Sub BlankLineBetweenSectionsKeepsWhatFollows()
+        IO.File.WriteAllLines(file, {"/a", "1", "/b", "2", "", "/c", "3", "/end"})
+        Assert.True(Cfgedit.Write(file, "/a", "x"))
+        Assert.True(Cfgedit.Write(file, "/c", "z"))
+        Assert.Equal({"/a", "x", "/b", "2", "", "/c", "z", "/end"}, IO.File.ReadAllLines(file))
+        Dim value As String = Nothing
+        Assert.True(Cfgedit.Read(file, "/c", value))
+        Assert.Equal("z", value)
+    End Sub
+
+    <Fact>
     Public Sub MissingFileIsNotReadOrWritten()
         Dim value As String = "kept?"
         Assert.False(Cfgedit.Read(file & ".missing", "/a", value))

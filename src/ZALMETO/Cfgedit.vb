@@ -14,16 +14,18 @@ Public Class Cfgedit
                 wfstr = IO.File.Open(cfgpath, IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite)
                 awfstr = IO.File.OpenRead(Environment.CurrentDirectory + "\temp.cfg")
             Catch e As Exception
-                Return False
+                ' Nothing has changed until the original is deleted; after that the catch below
+                ' puts the backup back.
+                If wfstr Is Nothing And IO.File.Exists(cfgpath) Then Return False
+                Throw
             End Try
 
             Dim wstr As New IO.StreamWriter(wfstr)
             Dim awstr As New IO.StreamReader(awfstr)
 
             str = awstr.ReadLine
-            ' ReadLine returns Nothing at end of file, which equals "" here, so copying stops at
-            ' the end or at the first blank line.
-            Do Until str = "" Or str = section
+            ' ReadLine returns Nothing at end of file, which stops the copying; blank lines are copied.
+            Do Until str Is Nothing Or str = section
                 wstr.WriteLine(str)
                 wstr.Flush()
                 str = awstr.ReadLine
@@ -41,7 +43,7 @@ Public Class Cfgedit
             Do Until str.StartsWith("/")
                 str = awstr.ReadLine
             Loop
-            Do Until str = ""
+            Do Until str Is Nothing
                 wstr.WriteLine(str)
                 wstr.Flush()
                 str = awstr.ReadLine
@@ -53,8 +55,8 @@ Public Class Cfgedit
 
             Return True
         Catch
-            awfstr.Close()
-            wfstr.Close()
+            If Not (awfstr Is Nothing) Then awfstr.Close()
+            If Not (wfstr Is Nothing) Then wfstr.Close()
             If IO.File.Exists(Environment.CurrentDirectory + "\temp.cfg") Then
                 If IO.File.Exists(cfgpath) Then
                     IO.File.Delete(cfgpath)
@@ -82,11 +84,12 @@ Public Class Cfgedit
             Dim rstr As New IO.StreamReader(rfstr)
             str = rstr.ReadLine
             ' Matches the header by prefix, whereas Write needs the exact line.
-            Do Until str = "" Or str.StartsWith(section)
+            Do Until str Is Nothing OrElse str.StartsWith(section)
                 str = rstr.ReadLine
             Loop
+            If str Is Nothing Then rfstr.Close() : Return False
             str = rstr.ReadLine
-            Do Until str = "" Or str.StartsWith("/")
+            Do Until str = "" OrElse str.StartsWith("/")
                 ' Lines are joined with no separator.
                 contents += str
                 str = rstr.ReadLine
