@@ -24,10 +24,15 @@ Public Class UpdateTests
             Assert.Equal("No Updates available.", form.AutSt.Text)
             Assert.Contains("request: 13_2026-03-01 12:00:00|", Session.ServerLog())
 
-            Cfgedit.Write(Path.Combine(Session.Folder, "user.cfg"), "/last update", "2026-01-10 09:00:00")
+            Dim cfg As String = Path.Combine(Session.Folder, "user.cfg")
+            Dim lines As List(Of String) = File.ReadAllLines(cfg).ToList()
+            lines.RemoveRange(lines.IndexOf("/connection user"), 2)
+            File.WriteAllLines(cfg, {"/connection user", "demo"}.Concat(lines))
+            Cfgedit.Write(cfg, "/last update", "2026-01-10 09:00:00")
             app.Click(form.Button15)
             Assert.Equal("Update finished.", form.AutSt.Text)
             Assert.Equal("1", form.nbofupd.Text)
+            Assert.Equal({"2026-03-01 12:00:00", "demo", "demo123"}, {Session.Setting("/last update"), Session.Setting("/connection user"), Session.Setting("/connection pass")})
             Assert.Empty(app.Seen)
         End Using
     End Sub

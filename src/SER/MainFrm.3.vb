@@ -494,6 +494,7 @@ Partial Public Class MainFrm
                     choicePnlShow()
                 Else
                     MessageBox.Show("Authentification error.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Return
                 End If
 
 
@@ -817,20 +818,22 @@ Partial Public Class MainFrm
                 update = File.Open(settingspath, FileMode.OpenOrCreate, FileAccess.ReadWrite)
                 last = File.OpenRead(Environment.CurrentDirectory & "\temp.cfg")
             Catch ex As Exception
+                ' Puts the copy back where the original was deleted or left empty.
+                If Not (update Is Nothing) Then update.Close() : File.Delete(settingspath)
+                If File.Exists(Environment.CurrentDirectory & "\temp.cfg") And Not File.Exists(settingspath) Then File.Move(Environment.CurrentDirectory & "\temp.cfg", settingspath)
                 MsgBox("The use settings file could not be accessed!", MsgBoxStyle.Critical, "Error!")
                 System.Windows.Forms.Application.Exit()
-
+                Exit Sub
             End Try
 
             fs = New StreamWriter(update)
             Dim str As String
             Dim stake As New StreamReader(last)
 
-            ' Copies lines up to the "/last update" marker. A blank line or the end of the file
-            ' also stops the loop, because ReadLine returns Nothing at the end and VB treats
-            ' Nothing as equal to "".
+            ' Copies lines, blank ones too, up to the "/last update" marker or the end of the file,
+            ' where ReadLine returns Nothing.
             str = stake.ReadLine()
-            While str <> "" And str <> "/last update"
+            While Not (str Is Nothing) And str <> "/last update"
                 Dim listdate As String = str
                 fs.WriteLine(listdate)
                 fs.Flush()
@@ -843,13 +846,10 @@ Partial Public Class MainFrm
             fs.WriteLine(dateUpdate)
             fs.Flush()
             str = stake.ReadLine()
-            ' Skips everything between the marker and "/connection user", so the old date and any
-            ' lines in that range are dropped. The file must contain "/connection user" after
-            ' "/last update".
-            While str <> "/connection user" : str = stake.ReadLine() : End While
-            ' Copies the rest of the file, starting with the "/connection user" line. Copying
-            ' stops at the first blank line, so any lines after it are not kept.
-            While str <> ""
+            ' Skips the old date, up to the next "/" line or the end of the file.
+            While Not (str Is Nothing OrElse str.StartsWith("/")) : str = stake.ReadLine() : End While
+            ' Copies the rest of the file, starting with that "/" line.
+            While Not (str Is Nothing)
                 Dim listdate As String = str
                 fs.WriteLine(listdate)
                 fs.Flush()

@@ -78,12 +78,12 @@ Partial Public Class MainFrm
         End Try
         Dim sr As New StreamReader(fs)
         Dim s As String = sr.ReadLine
-        While s <> "" And Not s.StartsWith("/timeout")
+        While Not (s Is Nothing) AndAlso Not s.StartsWith("/timeout")
             s = sr.ReadLine
         End While
         s = sr.ReadLine
         Try
-            defaultTimeout = CType(s, Integer)
+            If Not (s Is Nothing) Then defaultTimeout = CType(s, Integer)
         Catch Ex As Exception
         End Try
         fs.Close()
