@@ -69,6 +69,7 @@ Public Class RegisterTests
     Public Sub DirectEngineFillsAndSendsBothSignUpPages()
         Using app As New Session("demo", "demo123")
             Dim form As SER.MainFrm = Ready(app)
+            Session.Sql("UPDATE UProfile SET Telephone = NULL")
             form.RtCB.SelectedIndex = 1
             form.MotoareLv.Items(0).Checked = True
             app.Click(form.Button4)

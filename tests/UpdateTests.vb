@@ -38,19 +38,21 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
-    Public Sub SilentServerTimesOutAndStartWorksAgain()
+    Public Sub SilentOrLostServerEndsTheUpdateAndStartWorksAgain()
         Dim peer As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 7010)
         peer.Start()
         Dim silent As New Threading.Thread(
             Sub()
                 Using client As Net.Sockets.TcpClient = peer.AcceptTcpClient()
                     Dim reader As New StreamReader(client.GetStream())
+                    Dim send = Sub(line As String) client.GetStream().Write(Text.Encoding.ASCII.GetBytes(line & vbCrLf), 0, line.Length + 2)
                     reader.ReadLine()
-                    Dim answer() As Byte = Text.Encoding.ASCII.GetBytes("12_ACK|" & vbCrLf)
-                    client.GetStream().Write(answer, 0, answer.Length)
-                    Do While reader.ReadLine() IsNot Nothing
-                    Loop
-
+                    send("12_ACK|")
+                    reader.ReadLine()
+                    reader.ReadLine()
+                    send("16_Updates|" & vbCrLf & "2026-05-01 00:00:00")
+                    reader.ReadLine()
+                    send("INSERT INTO Motor (EngineName, ID) VALUES ('Lost', 77)")
                 End Using
             End Sub)
         silent.Start()
@@ -62,6 +64,11 @@ Public Class UpdateTests
             Assert.Equal("Connection lost.", form.AutSt.Text)
             Assert.EndsWith("Connection lost. Timeout expired!", app.Seen.Single())
             Assert.True(form.Button15.Enabled)
+            app.Click(form.Button15)
+            Assert.Equal("Connection lost...", form.AutSt.Text)
+            Assert.EndsWith("Connection lost. Timeout expired!", app.Seen(1))
+            Assert.True(form.Button15.Enabled)
+            Assert.Equal("0", Session.Query("SELECT COUNT(*) FROM Motor WHERE ID = 77"))
         End Using
         silent.Join()
         peer.Stop()

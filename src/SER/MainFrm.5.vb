@@ -104,14 +104,14 @@ Partial Public Class MainFrm
             DBMotoareCmd.Connection.Open()
             drl = DBMotoareCmd.ExecuteReader
             While drl.Read
-                uname = drl.GetString(0)
-                usurname = drl.GetString(1)
-                uemail = drl.GetString(2)
-                ucountry = drl.GetString(3)
-                usp = drl.GetString(4)
-                uaddress = drl.GetString(5)
-                uoccupation = drl.GetString(6)
-                utelephone = drl.GetString(7)
+                uname = If(drl.IsDBNull(0), Nothing, drl.GetString(0))
+                usurname = If(drl.IsDBNull(1), Nothing, drl.GetString(1))
+                uemail = If(drl.IsDBNull(2), Nothing, drl.GetString(2))
+                ucountry = If(drl.IsDBNull(3), Nothing, drl.GetString(3))
+                usp = If(drl.IsDBNull(4), Nothing, drl.GetString(4))
+                uaddress = If(drl.IsDBNull(5), Nothing, drl.GetString(5))
+                uoccupation = If(drl.IsDBNull(6), Nothing, drl.GetString(6))
+                utelephone = If(drl.IsDBNull(7), Nothing, drl.GetString(7))
             End While
 
             drl.Close()
@@ -402,6 +402,7 @@ Partial Public Class MainFrm
                         Me.AutSt.Text = "Connection lost..."
                         MsgBox("Connection lost. Timeout expired!")
                         Me.Button15.Enabled = True
+                        Me.wr.Close()
                         Exit Function
                     End If
 
@@ -413,7 +414,7 @@ Partial Public Class MainFrm
                         Try
                             tm = Me.TcpClient1.Socket.ReadLn(Chr(10), Me.defaultTimeout, -1)
                         Catch ex As Exception
-                            tm = Chr(13)
+                            tm = ""
                         End Try
 
 
@@ -421,6 +422,7 @@ Partial Public Class MainFrm
                             Me.AutSt.Text = "Connection lost..."
                             MsgBox("Connection lost. Timeout expired!")
                             Me.Button15.Enabled = True
+                            Me.wr.Close()
                             Exit Function
                         End If
                     End While
@@ -454,6 +456,8 @@ Partial Public Class MainFrm
                 Catch oy As NullReferenceException
                     Dim receive_file_err As NullReferenceException
                     receive_file_err = oy
+                    Me.AutSt.Text = "Connection lost..."
+                    MsgBox("Connection lost. " & receive_file_err.Message)
                     Me.Button15.Enabled = True
                 Catch oz As Indy.Sockets.IndyException.EIdException
                     Dim receive_file_err As Indy.Sockets.IndyException.EIdException
