@@ -533,11 +533,7 @@ Partial Public Class MainFrm
                     Me.AutSt.Text = "Conecting..."
 
                     Application.DoEvents()
-                    If Me.TcpClient1.Connected = False Then
-                        Me.TcpClient1.Port = Me.serverport
-                        Me.TcpClient1.Host = Me.serverIP
-                        Me.TcpClient1.Connect()
-                    End If
+                    ServerConnect()
                     Me.TcpClient1.Socket.WriteLn("7_" & Me.ConUser & " " & Me.md5(Me.ConPass) & "|")
                     cevaprimit = Me.TcpClient1.Socket.ReadLn(Chr(10), defaultTimeout, -1).ToLower
 
