@@ -7,7 +7,7 @@ Imports system.Math
 Imports Microsoft.VisualBasic
 Imports System.Data
 Imports System.Data.OleDb
-Imports IndySockets
+Imports Indy.Sockets
 Imports System.Drawing.Drawing2D
 
 Namespace SER
