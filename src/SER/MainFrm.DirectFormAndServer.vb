@@ -364,9 +364,6 @@ Partial Public Class MainFrm
 
     Private Function receive_file() As String
         Try
-            Dim i As Int32
-            i = 0
-
             Cfgedit.Read(Application.StartupPath & "\user.cfg", "/last update", Me.LastUpDate)
 
             Me.TcpClient1.Socket.WriteLn("13_" & Me.LastUpDate & "|")
@@ -444,26 +441,20 @@ Partial Public Class MainFrm
                     End If
 
                 Catch ox As IO.IOException
-                    Dim receive_file_err As IO.IOException
-                    receive_file_err = ox
                     Me.AutSt.Text = "Connection lost..."
                     Me.stopbt = False
 
-                    MsgBox("Connection lost. " & receive_file_err.Message)
+                    MsgBox("Connection lost. " & ox.Message)
                     Me.Button15.Enabled = True
 
 
                 Catch oy As NullReferenceException
-                    Dim receive_file_err As NullReferenceException
-                    receive_file_err = oy
                     Me.AutSt.Text = "Connection lost..."
-                    MsgBox("Connection lost. " & receive_file_err.Message)
+                    MsgBox("Connection lost. " & oy.Message)
                     Me.Button15.Enabled = True
                 Catch oz As Indy.Sockets.IndyException.EIdException
-                    Dim receive_file_err As Indy.Sockets.IndyException.EIdException
-                    receive_file_err = oz
                     Me.AutSt.Text = "Connection lost..."
-                    MsgBox("Connection lost. " & receive_file_err.Message)
+                    MsgBox("Connection lost. " & oz.Message)
                     Me.Button15.Enabled = True
                 Catch exp As Exception
                     Dim errp As ErrReport
@@ -564,8 +555,6 @@ Partial Public Class MainFrm
                     End Select
 
                 Catch ey As Indy.Sockets.IndyException.EIdException
-                    Dim connerr As Indy.Sockets.IndyException.EIdException
-                    connerr = ey
                     Me.AutSt.Text = "Connection failed."
                     Me.autenfificat = False
 

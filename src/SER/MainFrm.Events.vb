@@ -131,8 +131,7 @@ Partial Public Class MainFrm
         ' It stays Nothing if the failure happens before the first component lookup.
         Dim Indexcomp As String
         Try
-            Dim doc As New HTMLDocument
-            doc = AxWebBrowser2.Document
+            Dim doc As HTMLDocument = AxWebBrowser2.Document
             AxWebBrowser2.Parent = TabPage1
             Dim currentCount As Integer
             Dim querry As String

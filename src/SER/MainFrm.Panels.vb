@@ -651,14 +651,12 @@ Partial Public Class MainFrm
     End Sub
 
     Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button22.Click
-        Dim state As Boolean
-        state = True
-        ' Toggles the advanced group box. Case state is Case True, so exactly one branch runs.
+        ' Toggles the advanced group box.
         Select Case GroupBox2.Visible
             Case False
                 GroupBox2.Visible = True
                 Button22.Text = "Hide advanced"
-            Case state
+            Case True
                 GroupBox2.Visible = False
                 Button22.Text = "Show advanced"
         End Select
@@ -834,8 +832,7 @@ Partial Public Class MainFrm
             ' where ReadLine returns Nothing.
             str = stake.ReadLine()
             While Not (str Is Nothing) And str <> "/last update"
-                Dim listdate As String = str
-                fs.WriteLine(listdate)
+                fs.WriteLine(str)
                 fs.Flush()
                 str = stake.ReadLine()
             End While
@@ -850,8 +847,7 @@ Partial Public Class MainFrm
             While Not (str Is Nothing OrElse str.StartsWith("/")) : str = stake.ReadLine() : End While
             ' Copies the rest of the file, starting with that "/" line.
             While Not (str Is Nothing)
-                Dim listdate As String = str
-                fs.WriteLine(listdate)
+                fs.WriteLine(str)
                 fs.Flush()
                 str = stake.ReadLine()
             End While
