@@ -132,7 +132,7 @@ Partial Public Class MainFrm
         Me.firstPage = New System.Windows.Forms.ColumnHeader
         Me.Description = New System.Windows.Forms.ColumnHeader
         Me.DBMotoare = New System.Data.OleDb.OleDbConnection
-        Me.DBMotaoreAdapter = New System.Data.OleDb.OleDbDataAdapter
+        Me.DBMotoareAdapter = New System.Data.OleDb.OleDbDataAdapter
         Me.OleDbSelectCommand2 = New System.Data.OleDb.OleDbCommand
         Me.DBMotoareDS = New System.Data.DataSet
         Me.DataSet1 = New System.Data.DataSet
@@ -144,9 +144,9 @@ Partial Public Class MainFrm
         Next
         Me.SuspendLayout()
         '
-        'DBMotaoreAdapter
+        'DBMotoareAdapter
         '
-        Me.DBMotaoreAdapter.SelectCommand = Me.OleDbSelectCommand2
+        Me.DBMotoareAdapter.SelectCommand = Me.OleDbSelectCommand2
         Me.OleDbSelectCommand2.Connection = Me.DBMotoare
         '
         'choicePnl

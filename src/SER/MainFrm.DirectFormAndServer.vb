@@ -515,7 +515,7 @@ Partial Public Class MainFrm
 
         Try
             Dim cevaprimit As String
-            If Me.autenfificat = False Then
+            If Me.autentificat = False Then
 
 
 
@@ -533,32 +533,32 @@ Partial Public Class MainFrm
                         Case "12_ACK|".ToLower
 
                             Me.AutSt.Text = "Authentification successfull."
-                            Me.autenfificat = True
+                            Me.autentificat = True
                             Return True
                         Case "13_!ACK|".ToLower
 
                             Me.AutSt.Text = "Authentification failed."
-                            Me.autenfificat = False
+                            Me.autentificat = False
                             Return False
 
                         Case "".ToLower
 
                             Me.AutSt.Text = "Connection error."
                             MsgBox("Connection lost. Timeout expired!")
-                            Me.autenfificat = False
+                            Me.autentificat = False
                             Return False
 
                         Case Else
                             Me.AutSt.Text = "Connection error."
-                            Me.autenfificat = False
+                            Me.autentificat = False
                             Return False
                     End Select
 
                 Catch ey As Indy.Sockets.IndyException.EIdException
                     Me.AutSt.Text = "Connection failed."
-                    Me.autenfificat = False
+                    Me.autentificat = False
 
-                    Return Me.autenfificat
+                    Return Me.autentificat
 
                 Catch exp As Exception
                     Dim errp As ErrReport
@@ -570,7 +570,7 @@ Partial Public Class MainFrm
                     Return False
                 End Try
             Else
-                Me.autenfificat = True
+                Me.autentificat = True
                 Return True
             End If
         Catch exp As Exception

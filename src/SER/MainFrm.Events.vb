@@ -240,20 +240,20 @@ Partial Public Class MainFrm
 
 
                 Me.setSBText("Loading data from database. Please wait...")
-                DBMotaoreAdapter.SelectCommand.Connection = Me.DBMotoare
+                DBMotoareAdapter.SelectCommand.Connection = Me.DBMotoare
 
                 ' Any item other than "Browser" or "Direct" leaves the command text as it was set
                 ' before.
                 Select Case RtCB.SelectedItem
                     Case "Browser"
-                        DBMotaoreAdapter.SelectCommand.CommandText = "Select * from Motor where EngineType = False"
+                        DBMotoareAdapter.SelectCommand.CommandText = "Select * from Motor where EngineType = False"
                     Case "Direct"
-                        DBMotaoreAdapter.SelectCommand.CommandText = "Select * from Motor where EngineType = True"
+                        DBMotoareAdapter.SelectCommand.CommandText = "Select * from Motor where EngineType = True"
                 End Select
                 Try
                     DBMotoareDS.Clear()
                     MotoareLv.Items.Clear()
-                    DBMotaoreAdapter.Fill(DBMotoareDS)
+                    DBMotoareAdapter.Fill(DBMotoareDS)
                     For means = 0 To DBMotoareDS.Tables(0).Rows.Count - 1
                         Dim it As New ListViewItem
                         ' Item(1), (2) and (5) are read by position. With "Select *", they line up
@@ -311,21 +311,21 @@ Partial Public Class MainFrm
 
 
                 Me.setSBText("Loading data from database. Please wait...")
-                DBMotaoreAdapter.SelectCommand.Connection = Me.DBMotoare
+                DBMotoareAdapter.SelectCommand.Connection = Me.DBMotoare
                 ' This column list sets the positions read below: 1 is EngineName, 2 is ID and 5
                 ' is Firstpg.
-                DBMotaoreAdapter.SelectCommand.CommandText = "SELECT Description, EngineName, ID, EngineType, Guide, Firstpg FROM Motor WHERE EngineType = "
+                DBMotoareAdapter.SelectCommand.CommandText = "SELECT Description, EngineName, ID, EngineType, Guide, Firstpg FROM Motor WHERE EngineType = "
                 Select Case RtCB.SelectedItem
                     Case "Browser"
-                        DBMotaoreAdapter.SelectCommand.CommandText &= "False"
+                        DBMotoareAdapter.SelectCommand.CommandText &= "False"
                     Case "Direct"
-                        DBMotaoreAdapter.SelectCommand.CommandText &= "True"
+                        DBMotoareAdapter.SelectCommand.CommandText &= "True"
                 End Select
                 Try
                     DBMotoareDS.Clear()
                     MotoareLv.Items.Clear()
 
-                    DBMotaoreAdapter.Fill(DBMotoareDS)
+                    DBMotoareAdapter.Fill(DBMotoareDS)
                     For means = 0 To DBMotoareDS.Tables(0).Rows.Count - 1
                         Dim it As New ListViewItem
                         it.Text = DBMotoareDS.Tables(0).Rows(means).Item(1)

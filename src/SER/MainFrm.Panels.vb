@@ -58,10 +58,10 @@ Partial Public Class MainFrm
     Private Sub prselpanShow()
         'fill combo
         Me.Size = frmsizeChoice
-        Dim lastupdateStr As String
-        Cfgedit.Read(Application.StartupPath & "\user.cfg", "/savesettings", lastupdateStr)
+        Dim savesettingsStr As String
+        Cfgedit.Read(Application.StartupPath & "\user.cfg", "/savesettings", savesettingsStr)
         Dim str As String
-        str = lastupdateStr.ToLower
+        str = savesettingsStr.ToLower
         ' Values other than "true" or "false" leave the checkbox in its current state.
         If str = "true" Then
             untcb.Checked = True

@@ -80,7 +80,7 @@ Partial Public Class MainFrm
     Friend WithEvents OleDbDeleteCommand2 As System.Data.OleDb.OleDbCommand
     Friend WithEvents OleDbInsertCommand2 As System.Data.OleDb.OleDbCommand
     Friend WithEvents OleDbSelectCommand2 As System.Data.OleDb.OleDbCommand
-    Friend WithEvents DBMotaoreAdapter As System.Data.OleDb.OleDbDataAdapter
+    Friend WithEvents DBMotoareAdapter As System.Data.OleDb.OleDbDataAdapter
     Friend WithEvents testbut As System.Windows.Forms.Button
     Friend WithEvents Button24 As System.Windows.Forms.Button
     Friend WithEvents Button25 As System.Windows.Forms.Button
@@ -236,7 +236,7 @@ Partial Public Class MainFrm
     ''' <summary>
     ''' Starts False, so nothing counts as authenticated until it is set.
     ''' </summary>
-    Private autenfificat As Boolean 'True if user has submitted proper credentials
+    Private autentificat As Boolean 'True if user has submitted proper credentials
     Private defaultTimeout As Integer
 
     ''' <summary>
