@@ -369,14 +369,14 @@ Partial Public Class MainFrm
             Me.TcpClient1.Socket.WriteLn("13_" & Me.LastUpDate & "|")
 
 
-            Dim tempbuff As String = Me.TcpClient1.Socket.ReadLn(Chr(10), Me.defaultTimeout, -1)
+            Dim tempbuff As String = Me.TcpClient1.Socket.ReadLn(vbLf, Me.defaultTimeout, -1)
 
             If tempbuff = "16_Updates|" Then
 
                 Try
 
 
-                    Me.LastUpDate = Me.TcpClient1.Socket.ReadLn(Chr(10), Me.defaultTimeout, -1)
+                    Me.LastUpDate = Me.TcpClient1.Socket.ReadLn(vbLf, Me.defaultTimeout, -1)
 
                     Me.AutSt.Text = "Receiving..."
                     Application.DoEvents()
@@ -393,7 +393,7 @@ Partial Public Class MainFrm
                     Me.TcpClient1.Socket.WriteLn("12_|")
 
                     Dim tm As String
-                    tm = Me.TcpClient1.Socket.ReadLn(Chr(10), Me.defaultTimeout, -1)
+                    tm = Me.TcpClient1.Socket.ReadLn(vbLf, Me.defaultTimeout, -1)
 
                     If tm.Length = 0 Then
                         Me.AutSt.Text = "Connection lost..."
@@ -409,7 +409,7 @@ Partial Public Class MainFrm
                         Me.wr.WriteLine(tm)
 
                         Try
-                            tm = Me.TcpClient1.Socket.ReadLn(Chr(10), Me.defaultTimeout, -1)
+                            tm = Me.TcpClient1.Socket.ReadLn(vbLf, Me.defaultTimeout, -1)
                         Catch ex As Exception
                             tm = ""
                         End Try
@@ -526,7 +526,7 @@ Partial Public Class MainFrm
                     Application.DoEvents()
                     ServerConnect()
                     Me.TcpClient1.Socket.WriteLn("7_" & Me.ConUser & " " & Me.md5(Me.ConPass) & "|")
-                    cevaprimit = Me.TcpClient1.Socket.ReadLn(Chr(10), defaultTimeout, -1).ToLower
+                    cevaprimit = Me.TcpClient1.Socket.ReadLn(vbLf, defaultTimeout, -1).ToLower
 
                     Select Case cevaprimit
 
@@ -592,7 +592,7 @@ Partial Public Class MainFrm
         Try
             ServerConnect()
             Me.TcpClient1.Socket.WriteLn("7_" & Me.usertext.Text & " " & Me.md5(Me.passtext.Text) & "|")
-            Return Me.TcpClient1.Socket.ReadLn(Chr(10), defaultTimeout, -1).ToLower = "12_ACK|".ToLower
+            Return Me.TcpClient1.Socket.ReadLn(vbLf, defaultTimeout, -1).ToLower = "12_ACK|".ToLower
         Catch ey As Indy.Sockets.IndyException.EIdException
             Me.AutSt.Text = "Connection failed."
             Return False

@@ -13,14 +13,14 @@ Partial Public Class MainFrm
             bBMP = New Bitmap(Path.Combine(Application.StartupPath, "images", "bBMP.jpg"))
             cBMP = New Bitmap(Path.Combine(Application.StartupPath, "images", "cBMP.jpg"))
             Me.BackgroundImage = sBMP
-            ' Chr(13) & Chr(10) is a CR LF line break between the heading and the text.
-            Label23.Text = "UPDATE:" & Chr(13) & Chr(10) & "           If you press the update button, the program will connect to the SER Server and retrieve an update for the local search engines list. In the update window the following information will be displayed: status of the connection, number of updates retrieved from server, the beginning/ending time for the update and the elapsed time."
-            Label22.Text = "REGISTER:" & Chr(13) & Chr(10) & "           Here you can select the engines that you want to register your desired site. If you select an engine from the list, a brief description will be available in the bottom panel."
-            Label24.Text = "CONFIGURATION:" & Chr(13) & Chr(10) & "           Press this button to access the program options. The options are Profile Selection, Profile Administrator, Timout Settings, Connection Settings."
-            Label25.Text = "PROFILE SELECTION:" & Chr(13) & Chr(10) & "           You can select the user/site profile which can be defined in the profile administrator dialog. Also you can set the default settings for the next time."
-            Label26.Text = "PROFILE ADMINISTRATOR:" & Chr(13) & Chr(10) & "            There are 2 profiles types for users and for the sites. You can add/modify/delete profiles for both options."
-            Label27.Text = "TIMEOUT SETTINGS:" & Chr(13) & Chr(10) & "            Here insert the timeout value for the network connection. You should leave this particular value untouched. The default value is set to 3000 miliseconds."
-            Label28.Text = "CONNECTION SETTINGS:" & Chr(13) & Chr(10) & "            Write the user and password provided by the producer. The connection to the server can be tested."
+            ' vbCrLf is a CR LF line break between the heading and the text.
+            Label23.Text = "UPDATE:" & vbCrLf & "           If you press the update button, the program will connect to the SER Server and retrieve an update for the local search engines list. In the update window the following information will be displayed: status of the connection, number of updates retrieved from server, the beginning/ending time for the update and the elapsed time."
+            Label22.Text = "REGISTER:" & vbCrLf & "           Here you can select the engines that you want to register your desired site. If you select an engine from the list, a brief description will be available in the bottom panel."
+            Label24.Text = "CONFIGURATION:" & vbCrLf & "           Press this button to access the program options. The options are Profile Selection, Profile Administrator, Timout Settings, Connection Settings."
+            Label25.Text = "PROFILE SELECTION:" & vbCrLf & "           You can select the user/site profile which can be defined in the profile administrator dialog. Also you can set the default settings for the next time."
+            Label26.Text = "PROFILE ADMINISTRATOR:" & vbCrLf & "            There are 2 profiles types for users and for the sites. You can add/modify/delete profiles for both options."
+            Label27.Text = "TIMEOUT SETTINGS:" & vbCrLf & "            Here insert the timeout value for the network connection. You should leave this particular value untouched. The default value is set to 3000 miliseconds."
+            Label28.Text = "CONNECTION SETTINGS:" & vbCrLf & "            Write the user and password provided by the producer. The connection to the server can be tested."
             DBMotoare.ConnectionString = DBMotoareConnStr
 
             ' Setting the index raises RtCB_SelectedIndexChanged, but it loads nothing unless
