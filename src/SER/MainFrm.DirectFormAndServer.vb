@@ -335,7 +335,7 @@ Partial Public Class MainFrm
             Dim errp As ErrReport
             errp = New ErrReport(exp)
             errp.ShowDialog(Me)
-            If errp.getResult() = MsgBoxResult.Yes Then
+            If errp.getResult() = DialogResult.Yes Then
                 Me.senderr(errp.GetQuerry)
             End If
         End Try
@@ -356,7 +356,7 @@ Partial Public Class MainFrm
             Dim errp As ErrReport
             errp = New ErrReport(exp)
             errp.ShowDialog(Me)
-            If errp.getResult() = MsgBoxResult.Yes Then
+            If errp.getResult() = DialogResult.Yes Then
                 Me.senderr(errp.GetQuerry)
             End If
         End Try
@@ -460,7 +460,7 @@ Partial Public Class MainFrm
                     Dim errp As ErrReport
                     errp = New ErrReport(exp)
                     errp.ShowDialog(Me)
-                    If errp.getResult() = MsgBoxResult.Yes Then
+                    If errp.getResult() = DialogResult.Yes Then
                         Me.senderr(errp.GetQuerry)
                     End If
                 End Try
@@ -480,7 +480,7 @@ Partial Public Class MainFrm
             Dim errp As ErrReport
             errp = New ErrReport(exp)
             errp.ShowDialog(Me)
-            If errp.getResult() = MsgBoxResult.Yes Then
+            If errp.getResult() = DialogResult.Yes Then
                 Me.senderr(errp.GetQuerry)
             End If
         End Try
@@ -564,7 +564,7 @@ Partial Public Class MainFrm
                     Dim errp As ErrReport
                     errp = New ErrReport(exp)
                     errp.ShowDialog(Me)
-                    If errp.getResult() = MsgBoxResult.Yes Then
+                    If errp.getResult() = DialogResult.Yes Then
                         Me.senderr(errp.GetQuerry)
                     End If
                     Return False
@@ -577,7 +577,7 @@ Partial Public Class MainFrm
             Dim errp As ErrReport
             errp = New ErrReport(exp)
             errp.ShowDialog(Me)
-            If errp.getResult() = MsgBoxResult.Yes Then
+            If errp.getResult() = DialogResult.Yes Then
                 Me.senderr(errp.GetQuerry)
             End If
             Return False

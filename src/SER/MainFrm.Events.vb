@@ -91,9 +91,7 @@ Partial Public Class MainFrm
     Private Sub MainFrm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         Try
-            ' MessageBox.Show returns a DialogResult. The test works because MsgBoxResult.Yes and
-            ' DialogResult.Yes both have the value 6.
-            If MessageBox.Show("Are you sure you want to exit?", "Confirm exit", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = MsgBoxResult.Yes Then
+            If MessageBox.Show("Are you sure you want to exit?", "Confirm exit", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
                 ' The closing line is written only while the socket is connected. Writing to a
                 ' closed socket would throw.
