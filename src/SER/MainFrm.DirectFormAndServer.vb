@@ -186,23 +186,23 @@ Partial Public Class MainFrm
 
 
                     Case "text"
-                        Dim textbox As New Windows.Forms.Label
+                        Dim lbl As New Windows.Forms.Label
 
-                        textbox.Location = New Point(10, counterx)
+                        lbl.Location = New Point(10, counterx)
 
                         Dim captiontext As String
                         captiontext = CType(DBMotoareds.Tables(0).Rows.Item(i)("Caption"), String)
 
                         Dim mytooltip As New System.Windows.Forms.ToolTip
                         If captiontext.Length > 18 Then
-                            textbox.Text = captiontext.Remove(18, captiontext.Length - 18) & "..."
-                            mytooltip.SetToolTip(textbox, captiontext)
+                            lbl.Text = captiontext.Remove(18, captiontext.Length - 18) & "..."
+                            mytooltip.SetToolTip(lbl, captiontext)
                         Else
-                            textbox.Text = captiontext
+                            lbl.Text = captiontext
                         End If
-                        textbox.AutoSize = True
+                        lbl.AutoSize = True
 
-                        TabPage1.Controls.Add(textbox)
+                        TabPage1.Controls.Add(lbl)
                         Me.NrofComponents = Me.NrofComponents + 1
 
                         Dim texttext As New Windows.Forms.TextBox
@@ -214,7 +214,7 @@ Partial Public Class MainFrm
                         texttext.Tag = "forpage_" & DBMotoareds.Tables(0).Rows.Item(i)("NrPag")
                         TabPage1.Controls.Add(texttext)
 
-                        counterx = counterx + textbox.Height + 5
+                        counterx = counterx + lbl.Height + 5
 
                         mytooltip.SetToolTip(texttext, captiontext)
 
@@ -222,20 +222,20 @@ Partial Public Class MainFrm
 
                         '------------ textarea
 
-                        Dim textbox As New Windows.Forms.Label
-                        textbox.Location = New Point(10, counterx)
+                        Dim lbl As New Windows.Forms.Label
+                        lbl.Location = New Point(10, counterx)
                         Dim captiontext As String
                         captiontext = CType(DBMotoareds.Tables(0).Rows.Item(i)("Caption"), String)
                         Dim mytooltip As New System.Windows.Forms.ToolTip
                         If captiontext.Length > 18 Then
-                            textbox.Text = captiontext.Remove(18, captiontext.Length - 18) & "..."
-                            mytooltip.SetToolTip(textbox, captiontext)
+                            lbl.Text = captiontext.Remove(18, captiontext.Length - 18) & "..."
+                            mytooltip.SetToolTip(lbl, captiontext)
                         Else
-                            textbox.Text = captiontext
+                            lbl.Text = captiontext
                         End If
-                        textbox.AutoSize = True
+                        lbl.AutoSize = True
 
-                        TabPage1.Controls.Add(textbox)
+                        TabPage1.Controls.Add(lbl)
                         Me.NrofComponents = Me.NrofComponents + 1
 
                         Dim richtexttext As New Windows.Forms.RichTextBox
@@ -260,18 +260,18 @@ Partial Public Class MainFrm
                         TabPage1.Controls.Add(checkboxtext)
                         Me.NrofComponents = Me.NrofComponents + 1
                     Case "combobox"
-                        Dim textbox As New Windows.Forms.Label
-                        textbox.Location = New Point(10, counterx)
+                        Dim lbl As New Windows.Forms.Label
+                        lbl.Location = New Point(10, counterx)
                         Dim captiontext As String
                         captiontext = CType(DBMotoareds.Tables(0).Rows.Item(i)("Caption"), String)
                         Dim mytooltip As New System.Windows.Forms.ToolTip
                         If captiontext.Length > 18 Then
-                            textbox.Text = captiontext.Remove(18, captiontext.Length - 18) & "..."
-                            mytooltip.SetToolTip(textbox, captiontext)
+                            lbl.Text = captiontext.Remove(18, captiontext.Length - 18) & "..."
+                            mytooltip.SetToolTip(lbl, captiontext)
                         Else
-                            textbox.Text = captiontext
+                            lbl.Text = captiontext
                         End If
-                        textbox.AutoSize = True
+                        lbl.AutoSize = True
 
 
                         Dim combotext As New Windows.Forms.ComboBox
@@ -282,7 +282,7 @@ Partial Public Class MainFrm
                         combotext.Name = "cm_" & DBMotoareds.Tables(0).Rows.Item(i)("ID")
                         combotext.Tag = "forpage_" & DBMotoareds.Tables(0).Rows.Item(i)("NrPag")
                         counterx = counterx + combotext.Height + 5
-                        TabPage1.Controls.Add(textbox)
+                        TabPage1.Controls.Add(lbl)
                         TabPage1.Controls.Add(combotext)
                         mytooltip.SetToolTip(combotext, captiontext)
                         Me.NrofComponents = Me.NrofComponents + 1

@@ -231,7 +231,7 @@ Partial Public Class MainFrm
             ' The list is reloaded only while the register panel is shown. regPnl_VisibleChanged
             ' loads it when the panel appears.
             If regPnl.Visible = True Then
-                Dim means As Integer
+                Dim i As Integer
                 RichTextBox1.Text = ""
 
                 DBMotoare.ConnectionString = DBMotoareConnStr
@@ -252,14 +252,14 @@ Partial Public Class MainFrm
                     DBMotoareDS.Clear()
                     MotoareLv.Items.Clear()
                     DBMotoareAdapter.Fill(DBMotoareDS)
-                    For means = 0 To DBMotoareDS.Tables(0).Rows.Count - 1
+                    For i = 0 To DBMotoareDS.Tables(0).Rows.Count - 1
                         Dim it As New ListViewItem
                         ' Item(1), (2) and (5) are read by position. With "Select *", they line up
                         ' with EngineName, ID and Firstpg only if the Motor table's columns are in
                         ' that order.
-                        it.Text = DBMotoareDS.Tables(0).Rows(means).Item(1)
-                        it.SubItems.Add(DBMotoareDS.Tables(0).Rows(means).Item(2))
-                        it.SubItems.Add(DBMotoareDS.Tables(0).Rows(means).Item(5))
+                        it.Text = DBMotoareDS.Tables(0).Rows(i).Item(1)
+                        it.SubItems.Add(DBMotoareDS.Tables(0).Rows(i).Item(2))
+                        it.SubItems.Add(DBMotoareDS.Tables(0).Rows(i).Item(5))
                         MotoareLv.Items.Add(it)
 
                     Next
@@ -302,7 +302,7 @@ Partial Public Class MainFrm
     Private Sub regPnl_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles regPnl.VisibleChanged
         Try
             If regPnl.Visible = True Then
-                Dim means As Integer
+                Dim i As Integer
                 RichTextBox1.Text = ""
 
                 DBMotoare.ConnectionString = DBMotoareConnStr
@@ -324,11 +324,11 @@ Partial Public Class MainFrm
                     MotoareLv.Items.Clear()
 
                     DBMotoareAdapter.Fill(DBMotoareDS)
-                    For means = 0 To DBMotoareDS.Tables(0).Rows.Count - 1
+                    For i = 0 To DBMotoareDS.Tables(0).Rows.Count - 1
                         Dim it As New ListViewItem
-                        it.Text = DBMotoareDS.Tables(0).Rows(means).Item(1)
-                        it.SubItems.Add(DBMotoareDS.Tables(0).Rows(means).Item(2))
-                        it.SubItems.Add(DBMotoareDS.Tables(0).Rows(means).Item(5))
+                        it.Text = DBMotoareDS.Tables(0).Rows(i).Item(1)
+                        it.SubItems.Add(DBMotoareDS.Tables(0).Rows(i).Item(2))
+                        it.SubItems.Add(DBMotoareDS.Tables(0).Rows(i).Item(5))
                         MotoareLv.Items.Add(it)
 
                     Next

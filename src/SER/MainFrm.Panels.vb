@@ -826,15 +826,15 @@ Partial Public Class MainFrm
 
             fs = New StreamWriter(update)
             Dim str As String
-            Dim stake As New StreamReader(last)
+            Dim sr As New StreamReader(last)
 
             ' Copies lines, blank ones too, up to the "/last update" marker or the end of the file,
             ' where ReadLine returns Nothing.
-            str = stake.ReadLine()
+            str = sr.ReadLine()
             While Not (str Is Nothing) And str <> "/last update"
                 fs.WriteLine(str)
                 fs.Flush()
-                str = stake.ReadLine()
+                str = sr.ReadLine()
             End While
 
             ' Writes the marker line, then the new date in place of the old one.
@@ -842,14 +842,14 @@ Partial Public Class MainFrm
             fs.Flush()
             fs.WriteLine(dateUpdate)
             fs.Flush()
-            str = stake.ReadLine()
+            str = sr.ReadLine()
             ' Skips the old date, up to the next "/" line or the end of the file.
-            While Not (str Is Nothing OrElse str.StartsWith("/")) : str = stake.ReadLine() : End While
+            While Not (str Is Nothing OrElse str.StartsWith("/")) : str = sr.ReadLine() : End While
             ' Copies the rest of the file, starting with that "/" line.
             While Not (str Is Nothing)
                 fs.WriteLine(str)
                 fs.Flush()
-                str = stake.ReadLine()
+                str = sr.ReadLine()
             End While
 
             update.Close()
