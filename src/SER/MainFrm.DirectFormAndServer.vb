@@ -541,7 +541,7 @@ Partial Public Class MainFrm
                             Me.autentificat = False
                             Return False
 
-                        Case "".ToLower
+                        Case ""
 
                             Me.AutSt.Text = "Connection error."
                             MsgBox("Connection lost. Timeout expired!")
