@@ -43,7 +43,7 @@ Partial Public Class MainFrm
             chpan.Visible = False
             If Autentificare() = False Then
                 MessageBox.Show("Authentification error.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Call cfgpanhow()
+                Call cfgpanShow()
             Else
                 Call HelpPnlShow()
                 Call choicePnlShow()

@@ -36,7 +36,7 @@ Partial Public Class MainFrm
 #End Region
 
 #Region "Configuration Panel"
-    Private Sub cfgpanhow()
+    Private Sub cfgpanShow()
         Me.Size = frmsizeChoice
         TextBox2.Text = ConUser
         TextBox3.Text = ConPass
