@@ -13,7 +13,6 @@ Partial Public Class MainFrm
             bBMP = New Bitmap(Path.Combine(Application.StartupPath, "images", "bBMP.jpg"))
             cBMP = New Bitmap(Path.Combine(Application.StartupPath, "images", "cBMP.jpg"))
             Me.BackgroundImage = sBMP
-            ' vbCrLf is a CR LF line break between the heading and the text.
             Label23.Text = "UPDATE:" & vbCrLf & "           If you press the update button, the program will connect to the SER Server and retrieve an update for the local search engines list. In the update window the following information will be displayed: status of the connection, number of updates retrieved from server, the beginning/ending time for the update and the elapsed time."
             Label22.Text = "REGISTER:" & vbCrLf & "           Here you can select the engines that you want to register your desired site. If you select an engine from the list, a brief description will be available in the bottom panel."
             Label24.Text = "CONFIGURATION:" & vbCrLf & "           Press this button to access the program options. The options are Profile Selection, Profile Administrator, Timout Settings, Connection Settings."
